@@ -867,7 +867,9 @@ namespace MODBUS_config
 			// 
 			// Date
 			// 
+			this.Date.CustomFormat = "dd.MM.yy";
 			this.Date.Enabled = false;
+			this.Date.Format = System.Windows.Forms.DateTimePickerFormat.Custom;
 			this.Date.Location = new System.Drawing.Point(623, 67);
 			this.Date.Name = "Date";
 			this.Date.Size = new System.Drawing.Size(144, 20);
@@ -1302,6 +1304,8 @@ namespace MODBUS_config
 			// 
 			// DateEdit
 			// 
+			this.DateEdit.CustomFormat = "dd.MM.yy";
+			this.DateEdit.Format = System.Windows.Forms.DateTimePickerFormat.Custom;
 			this.DateEdit.Location = new System.Drawing.Point(144, 16);
 			this.DateEdit.MaxDate = new System.DateTime(2100, 12, 31, 0, 0, 0, 0);
 			this.DateEdit.MinDate = new System.DateTime(2008, 1, 1, 0, 0, 0, 0);

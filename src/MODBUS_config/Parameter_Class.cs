@@ -61,13 +61,13 @@ namespace MODBUS_config
 		public byte color = (byte)8;
 		public ushort AddedValue = 0;
 		public ushort NegateValue = 0;
-		public bool Exchangeable = true;
+		public bool Exchangeable = false;
 		public bool BoolVal = true;
 		public CommandType RWcommand = CommandType.Cmd0310;
 		public ushort BtnValue = 1;
 		public bool ExEnabled = true;
 		public float FloatVal = 0;
-		public bool GraphExchangeable = true;
+		public bool GraphExchangeable = false;
 		public int GraphPointCount = 0x10000;
 		public bool GrEnabled = true;
 		public Button GoGoBtn = null;

@@ -41,6 +41,7 @@ namespace MODBUS_config
       snP.PortName = _PortName;
       snP.ReadTimeout = TimeOut;
       snP.WriteTimeout = TimeOut;
+      ReFreshCOMSettings();
 
       try
       {
@@ -60,6 +61,7 @@ namespace MODBUS_config
     {
       if (snP.IsOpen)
         snP.Close();
+      Opened = false;
     }
 
     public bool PortIsOpened()
