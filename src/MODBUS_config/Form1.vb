@@ -35,7 +35,7 @@ Public Class Form1
         ' Format and the implicit number-to-text conversions use the current culture. Val only
         ' accepts '.' as the decimal separator, so displayed limits must use '.' to be written
         ' back.
-        System.Windows.Forms.Application.CurrentCulture = New System.Globalization.CultureInfo("EN-US")
+        System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("EN-US")
 
         If Not File.Exists("C:\factory.txt") Then
             Factory = False
@@ -293,8 +293,6 @@ Public Class Form1
             ' Writes go to the address that last answered. The combo may hold a new address to
             ' assign.
             Poll_address = Val(Val(cmb_SlaveAddress.Text))
-            C0_touched = False
-            C1_touched = False
             ' Sensor type
             If RX_Packet(3) < 6 Then
                 cmb_Type.SelectedIndex = RX_Packet(3)
@@ -387,6 +385,8 @@ Public Class Form1
                 ' ZMD regs
                 txt_C0.Text = Format(RX_Packet(35) * 256 + RX_Packet(36), "X4")
                 txt_C1.Text = Format(RX_Packet(37) * 256 + RX_Packet(38), "X4")
+                C0_touched = False
+                C1_touched = False
 
             End If
         End If

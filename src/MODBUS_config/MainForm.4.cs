@@ -193,7 +193,7 @@ namespace MODBUS_config
 				ReFreshGrid(this.AdjusteRgrid, dev.AdjusterGrid.ColWidth, dev.AdjusterGrid.Grid);
 			}
 
-			AdjusteRgrid.Tag = dev.AdjusterGrid;
+			AdjusteRgrid.Tag = dev.AdjusterGrid.Grid;
 		}
 		public void ReadAdjusterTab()
 		{

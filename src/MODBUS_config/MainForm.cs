@@ -570,6 +570,7 @@ namespace MODBUS_config
 			this.TEXTEdit.TabIndex = 51;
 			this.TEXTEdit.UseFlatMode = Infragistics.Win.DefaultableBoolean.False;
 			this.TEXTEdit.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
+			this.TEXTEdit.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.TEXTEdit_KeyPress);
 			// 
 			// label20
 			// 
@@ -1151,8 +1152,8 @@ namespace MODBUS_config
 			// 
 			// OTKpage
 			// 
-			this.OTKpage.Controls.Add(this.OTKgrid);
 			this.OTKpage.Controls.Add(this.RdHiden4019btn);
+			this.OTKpage.Controls.Add(this.OTKgrid);
 			this.OTKpage.Controls.Add(this.groupBox3);
 			this.OTKpage.Location = new System.Drawing.Point(4, 22);
 			this.OTKpage.Name = "OTKpage";
@@ -1199,6 +1200,7 @@ namespace MODBUS_config
 			this.RdHiden4019btn.Size = new System.Drawing.Size(120, 23);
 			this.RdHiden4019btn.TabIndex = 51;
 			this.RdHiden4019btn.Text = "Обновить";
+			this.RdHiden4019btn.Click += new System.EventHandler(this.RdAdjusterReadbtn_Click);
 			// 
 			// groupBox3
 			// 

@@ -78,13 +78,28 @@ namespace MODBUS_config
           erStr = "Device busy";
           break;
         case 248:
-          erStr = "TimeOut is Off!!!";
+          erStr = "Garbage in answer";
           break;
         case 249:
-          erStr = "TimeOut!!!";
+          erStr = "Less data in answer than requested";
           break;
         case 250:
-          erStr = "Com port open error !";
+          erStr = "Odd count of data bytes in answer";
+          break;
+        case 251:
+          erStr = "Wrong function code in answer";
+          break;
+        case 252:
+          erStr = "Wrong address in answer";
+          break;
+        case 253:
+          erStr = "CRC error in answer";
+          break;
+        case 254:
+          erStr = "No answer";
+          break;
+        case 255:
+          erStr = "Request send error";
           break;
         case 246:
           erStr = " Check device mode!";

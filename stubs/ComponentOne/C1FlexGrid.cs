@@ -355,7 +355,8 @@ namespace C1.Win.C1FlexGrid
 			}
 		}
 
-		// Draws check boxes, buttons, drop-down cells and cells merged with equal neighbours of their row.
+		// Draws every cell (Mono leaves out text taller than its row): check boxes, buttons, drop-down cells
+		// and cells merged with equal neighbours of their row.
 		protected override void OnCellPainting(DataGridViewCellPaintingEventArgs e)
 		{
 			base.OnCellPainting(e);
@@ -376,8 +377,6 @@ namespace C1.Win.C1FlexGrid
 					while (c1 < colCount - 1 && KindOf(r, c1 + 1) == Kind.Text && TextAt(r, c1 + 1) == text)
 						span.Width += Columns[++c1].Width;
 				}
-				if (c0 == c1)
-					return;
 				span.Width += e.CellBounds.X - span.X;
 				lastOfSpan = c == c1;
 			}

@@ -140,7 +140,7 @@ namespace Device
 							continue;
 						int p = fn == 6 ? 4 : 7 + 2 * i;
 						ushort v = (ushort)(q[p] << 8 | q[p + 1]);
-						dev.Hr[r] = Array.IndexOf(Commands, r) >= 0 ? (ushort)0 : v;
+						table[r] = Array.IndexOf(Commands, r) >= 0 ? (ushort)0 : v;
 						if (r == 0x0408)
 							newAddress = v;
 					}
@@ -171,7 +171,9 @@ namespace Device
 			Console.WriteLine("Device stand-in on " + args[0] + ": " + Slaves.Count + " device(s)");
 			while (true)
 			{
-				int n = port.Read(chunk, 0, chunk.Length);
+				int n;
+				try { n = port.Read(chunk, 0, chunk.Length); }
+				catch (IOException) { return; } // the line is gone
 				if (n <= 0)
 				{
 					Thread.Sleep(20);
