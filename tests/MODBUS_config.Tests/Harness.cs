@@ -44,6 +44,7 @@ namespace MODBUS_config.Tests
 			Constants.ApplicationDIR = Dir;
 			Constants.LOGfile = Dir + "\\exchange.log";
 			Constants.EnableLOG = false;
+			Constants.LOGLength = 10000;
 		}
 
 		Process Start(string exe, string args)
@@ -110,7 +111,7 @@ namespace MODBUS_config.Tests
 		/// <summary>Any other modal window</summary>
 		public Action<Form> OnForm;
 		readonly List<Exception> errors = new List<Exception>();
-		readonly HashSet<Form> answered = new HashSet<Form>();
+		readonly Dictionary<Form, DateTime> answered = new Dictionary<Form, DateTime>();
 
 		public static void Run(Action<Ui> body)
 		{
@@ -118,7 +119,8 @@ namespace MODBUS_config.Tests
 			var t = new Thread(() =>
 			{
 				var ui = new Ui();
-				Application.ThreadException += (s, e) => ui.errors.Add(e.Exception);
+				System.Threading.ThreadExceptionEventHandler onError = (s, e) => ui.errors.Add(e.Exception);
+				Application.ThreadException += onError;
 				var tm = new System.Windows.Forms.Timer { Interval = 50 };
 				tm.Tick += (s, e) => ui.AnswerDialogs();
 				try
@@ -139,20 +141,21 @@ namespace MODBUS_config.Tests
 						if (f != ui.F) f.Close();
 					ui.F?.Dispose();
 					MainForm.MForm = null;
+					Application.ThreadException -= onError;
 				}
-			});
+			}) { IsBackground = true };
 			t.SetApartmentState(ApartmentState.STA);
 			t.Start();
-			t.Join();
+			if (!t.Join(180000))
+				throw new TimeoutException("the window hangs");
 			if (fault != null)
 				throw new Exception(fault.Message, fault);
 		}
 
 		void AnswerDialogs()
 		{
-			answered.RemoveWhere(f => !f.Visible);
 			Form top = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && f.Modal);
-			if (top == null || answered.Contains(top))
+			if (top == null || answered.TryGetValue(top, out DateTime t) && (DateTime.Now - t).TotalSeconds < 1)
 				return;
 			if (top.GetType().Name == "MessageBoxForm")
 			{
@@ -177,7 +180,7 @@ namespace MODBUS_config.Tests
 			}
 			else if (OnForm != null)
 				OnForm(top);
-			answered.Add(top);
+			answered[top] = DateTime.Now;
 		}
 
 		public static object Field(object o, string name)

@@ -113,6 +113,9 @@ namespace MODBUS_config.Tests
 				{
 					Dev_Universal_Class d = ui.Open(1);
 					var text = ui.Get<UltraTextEditor>("TEXTEdit");
+					var key = new KeyPressEventArgs('Я');
+					typeof(Control).GetMethod("OnKeyPress", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(text, new object[] { key });
+					Assert.True(key.Handled);
 					text.Text = "NEW TEXT";
 					ui.Click("TEXTWrBtn");
 					text.Text = "";
@@ -143,12 +146,12 @@ namespace MODBUS_config.Tests
 					ui.Pump(50);
 					C1FlexGrid g = ui.Get<C1FlexGrid>("TreeXXPnl");
 					Assert.Equal(1.25f, g[1, 1]);
+					ui.Edit(g, 8, 1, "x");
+					Assert.Equal((ushort)100, g[8, 1]);
 					ui.Edit(g, 1, 1, 2.5f);
 					d.GetParameterByName("gain").FloatVal = 0;
 					ui.Click("ReFreshGridBtn");
-					Assert.Equal(2.5f, g[1, 1]);
-					ui.Edit(g, 8, 1, "x");
-					Assert.Equal((ushort)100, g[8, 1]);
+					Assert.Equal(2.5f, d.GetParameterByName("gain").FloatVal);
 					ui.Click(d.GetParameterByName("blink").GoGoBtn);
 					ui.Click("WrParamBtn");
 					ui.Click("DEFAULT_SET");
@@ -228,6 +231,9 @@ namespace MODBUS_config.Tests
 					chart.ChartArea.AxisX.AutoMax = chart.ChartArea.AxisY.AutoMin = false;
 					ui.Tool("sZoomAllTool");
 					Assert.True(chart.ChartArea.AxisX.AutoMax && chart.ChartArea.AxisY.AutoMin);
+					chart.ChartArea.AxisX.AutoMax = false;
+					ui.Tool("XautoMaxtool");
+					Assert.True(chart.ChartArea.AxisX.AutoMax);
 					ui.FileName = line.Dir + "/chart.bmp";
 					ui.Tool("ImageFileTool");
 					ui.WaitFor(() => File.Exists(ui.FileName) && new FileInfo(ui.FileName).Length > 1000);
@@ -273,16 +279,19 @@ namespace MODBUS_config.Tests
 			using (var line = new Line())
 				Ui.Run(ui =>
 				{
-					string log = line.Dir + "/exchange.log";
+					string log = line.Dir + "/x.log";
 					bool on = true;
+					string shown = null;
 					ui.OnForm = f =>
 					{
+						shown = F<TextBox>(f, "LOGfileEdit").Text;
+						F<TextBox>(f, "LOGfileEdit").Text = log;
 						F<CheckBox>(f, "EnableLOGCheck").Checked = on;
 						F<NumericUpDown>(f, "LOGLengthEdit").Value = 3;
 						f.DialogResult = DialogResult.OK;
 					};
 					ui.Tool("LOGTool");
-					Assert.True(Constants.EnableLOG);
+					Assert.Equal((line.Dir + "\\exchange.log", true), (shown, Constants.EnableLOG));
 					ui.Search(1, 1);
 					string[] lines = File.ReadAllLines(log);
 					Assert.Equal(3, lines.Length);
@@ -290,6 +299,7 @@ namespace MODBUS_config.Tests
 					Assert.EndsWith("COM7 << 01 03 04 01 00 00 40 FA 3F", lines[2]);
 					on = false;
 					ui.Tool("LOGTool");
+					Assert.Equal((log, false), (shown, Constants.EnableLOG));
 					File.Delete(log);
 					ui.Search(1, 1);
 					Assert.False(File.Exists(log));
