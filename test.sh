@@ -3,6 +3,8 @@
 set -e
 cd "$(dirname "$0")"
 ./build.sh
+# Mono's file dialogs (.prj files, chart image) refuse every typed name where ~/Desktop is missing.
+mkdir -p ~/Desktop
 export LANG=ru_RU.UTF-8 MONO_IOMAP=all LD_PRELOAD=$PWD/stubs/pty/libptyshim.so
 runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
 fail=0

@@ -44,18 +44,18 @@ Public Class Form1
         End If
 
         Dim s As String
-        Dim i As Integer = 0
+        Dim i As Integer = -1
         cmb_Port.Items.Clear()
         For Each s In portsFound
             cmb_Port.Items.Add(s)
-            ' i = 0 also means no port has been chosen yet; COM1 and COM2 are passed over.
-            If s <> "COM1" And s <> "COM2" And i = 0 Then
+            ' i = -1 means no port has been chosen yet; COM1 and COM2 are passed over.
+            If s <> "COM1" And s <> "COM2" And i = -1 Then
                 i = cmb_Port.Items.Count - 1
             End If
         Next
 
         If cmb_Port.Items.Count > 0 Then
-            cmb_Port.SelectedIndex = i
+            cmb_Port.SelectedIndex = Math.Max(i, 0)
         End If
 
         cmb_PortBaudrate.SelectedIndex = 3
@@ -400,7 +400,7 @@ Public Class Form1
         Dim value As Integer
         If C0_touched Then
             ' Коэффициенты пересчета - "ZMD регистры C0"
-            value = Val("&H" + txt_C0.Text)
+            value = Val("&H" + txt_C0.Text + "&") ' "&" reads it as Long: 8000 to FFFF stay positive
             If value >= 0 And value < 65536 Then
                 TX_CRC = &HFFFF
                 TX_Index = 0
@@ -426,7 +426,7 @@ Public Class Form1
 
         If C1_touched Then
             ' Коэффициенты пересчета - "ZMD регистры C1"
-            value = Val("&H" + txt_C1.Text)
+            value = Val("&H" + txt_C1.Text + "&")
             If value >= 0 And value < 65536 Then
                 TX_CRC = &HFFFF
                 TX_Index = 0

@@ -513,7 +513,7 @@ namespace MODBUS_config
 				StopRW = false;
 
 				if (Err > 0)
-					Progress.SetErrorMsg(Constants.ErrReadParam);
+					Progress.SetErrorMsg(Constants.ErrWriteParam);
 				else
 					Progress.SetErrorMsg(Constants.OkWrite);
 			}

@@ -63,6 +63,8 @@ namespace MODBUS_config
 			// ProgressForm
 			// 
 			this.AutoScaleBaseSize = new System.Drawing.Size(5, 13);
+			this.AutoSize = true;
+			this.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowOnly;
 			this.ClientSize = new System.Drawing.Size(392, 122);
 			this.ControlBox = false;
 			this.Controls.Add(this.AbortBtn);
@@ -70,6 +72,7 @@ namespace MODBUS_config
 			this.Controls.Add(this.MsgLbl);
 			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
 			this.Name = "ProgressForm";
+			this.Padding = new System.Windows.Forms.Padding(0, 0, 0, 7);
 			this.ShowInTaskbar = false;
 			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
 			this.VisibleChanged += new System.EventHandler(this.ProgressForm_VisibleChanged);

@@ -105,6 +105,15 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub Start_ChoosesTheFirstPortListed()
+        L = New Line(nearLink:="/dev/ttyUSB97")
+        Using l2 As New Line(nearLink:="/dev/ttyUSB98")
+            F.Show()
+        End Using
+        Assert.Equal(0, F.cmb_Port.SelectedIndex)
+    End Sub
+
+    <Fact>
     Public Sub OpenAndClose()
         Open(New Line())
         Assert.True(F.SerialPort1.IsOpen)
@@ -139,6 +148,17 @@ Public Class Form1Tests
         Assert.InRange(log.IndexOf("01 47 00 11"), 0, log.IndexOf("01 46 00 00")) ' C1 first
         F.btn_ReadAll.PerformClick() ' at address 7 now
         Assert.Equal({"ДИ", "54321", "1.01", "0.5", "МПа", "МПа", "0", "2.5", "25", "1000", "EVEN", "9600", "Линейное", "2 сек.", "1234", "4321"}, Fields())
+    End Sub
+
+    <Fact>
+    Public Sub WriteAll_TakesZmdRegistersFrom8000ToFFFF()
+        Open(New Line("sensor.txt"))
+        F.btn_ReadAll.PerformClick()
+        F.txt_C0.Text = "ABCD"
+        F.txt_C1.Text = "8001"
+        F.btn_WriteAll.PerformClick()
+        F.btn_ReadAll.PerformClick()
+        Assert.Equal({"ABCD", "8001"}, {F.txt_C0.Text, F.txt_C1.Text})
     End Sub
 
     <Fact>

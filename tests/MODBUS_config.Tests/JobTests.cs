@@ -164,6 +164,21 @@ namespace MODBUS_config.Tests
 		}
 
 		[Fact]
+		public void WriteAll_ToALostDeviceSaysTheWriteFailedInAWholeProgressWindow()
+		{
+			using (var line = new Line())
+				Ui.Run(ui =>
+				{
+					ui.Open(1);
+					line.Unplug();
+					ui.Click("WrParamBtn");
+					Assert.Equal(new[] { Constants.WriteAllStartText, Constants.ErrWriteParam }, ui.Msgs);
+					ProgressForm p = F<ProgressForm>(ui.F, "Progress");
+					Assert.InRange(F<Button>(p, "AbortBtn").Bottom, 0, p.ClientSize.Height);
+				});
+		}
+
+		[Fact]
 		public void PeriodicExchange_UpdatesTheGridStopsAndEndsOnALostDevice()
 		{
 			using (var line = new Line())
