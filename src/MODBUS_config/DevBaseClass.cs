@@ -681,7 +681,7 @@ namespace MODBUS_config
           try
           {
             if (DATE_buf.Length > 2)
-              this.DATE = new DateTime(DATE_buf[2], DATE_buf[1], DATE_buf[0]);
+              this.DATE = new DateTime(DATE_buf[2] + 2000, DATE_buf[1], DATE_buf[0]);
           }
           catch
           {

@@ -487,7 +487,7 @@ namespace MODBUS_config
 			ushort[] arr=new ushort[1];
 			arr[0]=1; //сброс
 	    	bool wrOk = ParentPort.WriteRegisters10(Address,1048,1,arr,ref ErrCode);
-			ushort ready=0;
+			ushort ready=1;
 			if(wrOk)
 			{
 				for(int i=0;i<20;i++) //20 - это чтобы не было вечного цикла
@@ -504,7 +504,7 @@ namespace MODBUS_config
 
 			if(!wrOk) //если Тру, то всё отправилось на устр-во. Если нет, то ошибка MODBUS
 				return "GoRESET(wr) - " + ParentPort.DecryptError(ErrCode);
-			if(ready != 1) //ready=0 - сброс закончен. 1 - идёт сброс. 2 - непредвиденный сбой
+			if(ready == 0) //ready=0 - сброс закончен. 1 - идёт сброс. 2 - непредвиденный сбой
 				return "Устройство перезапущено.";
 			return "Ошибка перезапуска.";
 		}
@@ -546,7 +546,7 @@ namespace MODBUS_config
 			ushort[] arr=new ushort[1];
 			arr[0]=1; //установить заводские
 			bool wrOk = ParentPort.WriteRegisters10(Address,1051,1,arr,ref ErrCode);
-			ushort ready=0;
+			ushort ready=1;
 			if(wrOk)
 			{
 				for(int i=0;i<20;i++) //20 - цикл ожидания конца операции
@@ -563,7 +563,7 @@ namespace MODBUS_config
 
 			if(!wrOk) 
 				return "Данный прибор не поддерживает эту функцию.";
-			if(ready != 1) //ready=0 - готово. 1 - идёт установка. 2 - непредвиденный сбой
+			if(ready == 0) //ready=0 - готово. 1 - идёт установка. 2 - непредвиденный сбой
 				return "Заводские установки записаны.";
 			return "Ошибка.";
 		}
@@ -607,7 +607,7 @@ namespace MODBUS_config
 			ushort[] arr=new ushort[1];
 			arr[0]=1; //Загрузка коэффициентов
 	    	bool wrOk = ParentPort.WriteRegisters10(Address,1053,1,arr,ref ErrCode);
-			ushort ready=0;
+			ushort ready=1;
 			if(wrOk)
 			{
 				for(int i=0;i<20;i++) //20 - это чтобы не было вечного цикла
@@ -624,7 +624,7 @@ namespace MODBUS_config
 
 			if(!wrOk) //если Тру, то всё отправилось на устр-во. Если нет, то ошибка MODBUS
 				return "Данный прибор не поддерживает эту функцию.";
-			if(ready != 1) //ready=0 - сброс закончен. 1 - идёт сброс. 2 - непредвиденный сбой
+			if(ready == 0) //ready=0 - сброс закончен. 1 - идёт сброс. 2 - непредвиденный сбой
 				return "Калибровочные коэффициенты восстановлены.";
 			return "Ошибка восстановления коэффициентов.";
 		}
@@ -662,7 +662,7 @@ namespace MODBUS_config
 			arr[0]=1; //Инициализировать
 			bool wrOk = ParentPort.WriteRegisters10(Address,1055,1,arr,ref ErrCode);
 
-			ushort	ready = 0;
+			ushort	ready = 1;
 			if(wrOk)
 			{
 				for(int i=0;i<20;i++) //20 - цикл ожидания конца операции
@@ -679,7 +679,7 @@ namespace MODBUS_config
 
 			if(!wrOk) 
 				return "GoINIT_ALL(wr) - " + ParentPort.DecryptError(ErrCode);
-			if(ready != 1) //ready=0 - готово. 1 - идёт установка. 2 - непредвиденный сбой
+			if(ready == 0) //ready=0 - готово. 1 - идёт установка. 2 - непредвиденный сбой
 				return "Параметры инициализированы.";
 			return "Ошибка инициализации.";
 		}
@@ -699,7 +699,7 @@ namespace MODBUS_config
 			ushort[] arr=new ushort[1];
 			arr[0]=1; 
 			bool wrOk = ParentPort.WriteRegisters10(Address,1054,1,arr,ref ErrCode);
-			ushort	ready = 0;
+			ushort	ready = 1;
 			if(wrOk)
 			{
 				for(int i=0;i<20;i++) //20 - цикл ожидания конца операции
@@ -717,7 +717,7 @@ namespace MODBUS_config
 
 			if(!wrOk) 
 				return "SAVE_CLB(wr) - " + ParentPort.DecryptError(ErrCode);
-			if(ready != 1) 
+			if(ready == 0) 
 				return "Резервная копия калибровочных коэффициентов создана успешно.";
 			return "Ошибка cоздания резервной копии калибровочных коэфф.";
 		}

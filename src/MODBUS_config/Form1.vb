@@ -449,6 +449,12 @@ Public Class Form1
 
         End If
 
+        ' Before a read, or after one that returned an unknown code, a list has no choice to send.
+        If cmb_Type.SelectedIndex < 0 Or cmb_Class.SelectedIndex < 0 Or cmb_Units.SelectedIndex < 0 Or cmb_Parity.SelectedIndex < 0 Or
+                cmb_Baudrate.SelectedIndex < 0 Or cmb_Transfer.SelectedIndex < 0 Or cmb_Damping.SelectedIndex < 0 Then
+            LogAppend("Не выбраны настройки датчика" & vbCrLf, Color.Red)
+            Exit Sub
+        End If
 
         TX_CRC = &HFFFF
         TX_Index = 0

@@ -433,6 +433,7 @@ namespace MODBUS_config
             catch (Exception e)
             {
                 AddLogMsg("Read 4019 error:  " + e.Message);
+                return false;
             }
             return true;
         }

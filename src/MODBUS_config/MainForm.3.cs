@@ -430,6 +430,7 @@ namespace MODBUS_config
 			catch (Exception ex)
 			{
 				AddLogMsg("Write thread error:  " + ex.Message);
+				Err ++;
 			}
 			finally
 			{
@@ -504,6 +505,7 @@ namespace MODBUS_config
 			catch (Exception ex)
 			{
 				AddLogMsg("Read thread error:  " + ex.Message);
+				Err ++;
 			}
 			finally
 			{

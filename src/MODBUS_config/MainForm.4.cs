@@ -461,7 +461,10 @@ namespace MODBUS_config
 						{
 							SelectedIndex = LogList.Items.Add(DateTime.Now.ToString("HH:mm:ss") + " " + msg);
 							while (LogList.Items.Count > 1000)
+							{
 								LogList.Items.RemoveAt(0);
+								SelectedIndex--;
+							}
 						}
 						LogList.SelectedIndex = SelectedIndex;
 						LogMsg.Clear();

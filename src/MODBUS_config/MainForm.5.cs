@@ -310,7 +310,16 @@ namespace MODBUS_config
 			DateTime dt = DateTime.Now;
 			TimeLbl.Text = dt.ToString("dd.MM.yyyy", System.Globalization.DateTimeFormatInfo.InvariantInfo) + "   "
 				+ dt.ToString("T", System.Globalization.DateTimeFormatInfo.InvariantInfo);
-			dt = new DateTime((int)timepar[0].UshortVal, (int)timepar[1].UshortVal, (int)timepar[2].UshortVal, (int)timepar[3].UshortVal, (int)timepar[4].UshortVal, (int)timepar[5].UshortVal);
+			try
+			{
+				dt = new DateTime((int)timepar[0].UshortVal, (int)timepar[1].UshortVal, (int)timepar[2].UshortVal, (int)timepar[3].UshortVal, (int)timepar[4].UshortVal, (int)timepar[5].UshortVal);
+			}
+			catch
+			{
+				TimeDevLbl.Text = "Некорректное время";
+				TimeDLbl.Text = "";
+				return;
+			}
 			TimeDevLbl.Text = dt.ToString("dd.MM.yyyy", System.Globalization.DateTimeFormatInfo.InvariantInfo) + "   "
 				+ dt.ToString("T", System.Globalization.DateTimeFormatInfo.InvariantInfo);
 
@@ -334,6 +343,11 @@ namespace MODBUS_config
 			int i, m;
 			Time.SYSTEMTIME sysTim;
 			DateTime[] dt = new DateTime[2];
+			if(LastDevTab == null)
+			{
+				AddLogMsg(Constants.ErrReadDef);
+				return;
+			}
 			Dev_Universal_Class currDev = LastDevTab.Tag as Dev_Universal_Class;
 
 			try 

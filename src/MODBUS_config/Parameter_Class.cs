@@ -207,7 +207,7 @@ namespace MODBUS_config
 			}
 			ushort ParCount = (ushort)Math.Ceiling((double)ParLConst / 8);
 			if (ParCount < 2) ParCount = 2;
-			return (ushort)(ParCount / 2);
+			return (ushort)((ParCount + 1) / 2);
 		
 		}
 
@@ -285,7 +285,7 @@ namespace MODBUS_config
 						temp = new ushort[DataArray.Length];
 						for (int i = temp.Length - 1; i > 1; i--) temp[i] = DataArray[i - 2];
 
-						float tempFloat = this.FloatVal;
+						float tempFloat = this.FloatVal - AddedValue + NegateValue;
 						ushort* tempUSh = (ushort*)(&tempFloat);
 						temp[1] = *tempUSh;
 						tempUSh++;
@@ -295,10 +295,11 @@ namespace MODBUS_config
 				default:
 					if (DataArray.Length > 0)
 					{
+						ushort parVal = (this.Type == ParType.Sshort) ? (ushort)SshortVal : UshortVal;
 						if (this.bitsCount > 0) //Может идти упаковка нескольких значений (число - бит) в одном регистре
 						{
 							temp = ArrayShiftLeft(DataArray, bitsCount);
-							ushort tVal = (ushort)(UshortVal - AddedValue + NegateValue);
+							ushort tVal = (ushort)(parVal - AddedValue + NegateValue);
 							temp[0] = (ushort)(tVal | temp[0]);
 
 						}
@@ -308,7 +309,7 @@ namespace MODBUS_config
 							{
 								temp = new ushort[DataArray.Length];
 								for (int i = temp.Length - 1; i > 0; i--) temp[i] = DataArray[i - 1];
-								temp[0] = UshortVal;
+								temp[0] = (ushort)(parVal - AddedValue + NegateValue);
 							}
 						}
 					}
@@ -407,6 +408,10 @@ namespace MODBUS_config
 					return temp;
 					
 				case ParType.GoGoBtn:
+					return temp;
+
+				case ParType.Sshort:
+					this.SshortVal = (short)this.UshortVal;
 					return temp;
 					
 				case ParType.bit1:
@@ -534,7 +539,9 @@ namespace MODBUS_config
 				case ParType.bit14:
 				case ParType.bit15:
 				case ParType.bit16:
-					ReadParam(); //для начала читаем старое значение
+					bool bitVal = this.BoolVal;
+					string rMsg = ReadParam(); //для начала читаем старое значение
+					if (rMsg != "") return rMsg;
 					
 					ushort mask = 0;
 					switch (this.Type)
@@ -572,7 +579,8 @@ namespace MODBUS_config
 						case ParType.bit16: mask = 32768; break;
 					}
 
-					this.UshortVal = (this.BoolVal) ? (ushort)(this.UshortVal | mask) : (ushort)(this.UshortVal & ~mask);
+					this.UshortVal = (bitVal) ? (ushort)(this.UshortVal | mask) : (ushort)(this.UshortVal & ~mask);
+					this.BoolVal = bitVal;
 
 					return this.WriteUshort(this.UshortVal);
 					
@@ -648,7 +656,7 @@ namespace MODBUS_config
 					return this.ParentDevice.ParentPort.DecryptError((byte)0xf7);
 				}
 				byte Err = 0;
-				ushort[] masReg = new ushort[2];
+				ushort[] masReg = null;
 				if (this.RWcommand == CommandType.Cmd0310) masReg = this.ParentDevice.ParentPort.ReadRegisters03(this.ParentDevice.Address, this.StartReg, ClasterParCount, ref Err);
 				else if (this.RWcommand == CommandType.Cmd010F) masReg = this.ParentDevice.ParentPort.ReadCoils01(this.ParentDevice.Address, this.StartReg, ClasterParCount, ref Err);
 				if (wasOpen) this.ParentDevice.ParentPort.Close();
@@ -1078,7 +1086,8 @@ namespace MODBUS_config
 				case ParType.bit14:
 				case ParType.bit15:
 				case ParType.bit16:
-					ReadParam(); //для начала читаем старое значение
+					string rMsg = ReadParam(); //для начала читаем старое значение
+					if (rMsg != "") return rMsg;
 					
 					ushort mask = 0;
 					switch (this.Type)

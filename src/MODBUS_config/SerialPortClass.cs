@@ -151,16 +151,16 @@ namespace MODBUS_config
       if (Napr == 0)
       {
         strHex = pSource;
-        if (strHex.Substring(0, 2).ToUpper() == "0X")
+        if (strHex.ToUpper().StartsWith("0X"))
           strHex = strHex.Remove(0, 2);
 
         try
         {
           for (int i = 0; i < (int)(strHex.Length / 2); i++)
           {
-            pDest[i] = System.Convert.ToByte(strHex.Substring(2 * i, 2), 16);
             if (i >= SrcLen)
               break;
+            pDest[i] = System.Convert.ToByte(strHex.Substring(2 * i, 2), 16);
           }
         }
         catch
@@ -178,12 +178,12 @@ namespace MODBUS_config
         {
           for (int i = 0; i < SrcLen; i++)
             strHex += String.Format("{0:X02}", pSource[i]);
+          System.Convert.FromBase64String(strHex).CopyTo(pDest, 0);
         }
         catch
         {
           return false;
         }
-        pDest = System.Convert.FromBase64String(strHex);
 
         return true;
       }

@@ -135,6 +135,8 @@ Public Class Form1Tests
     <Fact>
     Public Sub WriteAll_ChangesTheSensorAndMovesItToTheNewAddress()
         Open(New Line("sensor.txt"))
+        F.btn_WriteAll.PerformClick() ' before a read nothing is chosen, so nothing is written
+        Assert.DoesNotContain("01 46", F.rtb_Log.Text)
         F.btn_ReadAll.PerformClick()
         F.txt_Serial.Text = "54321"
         F.cmb_Units.SelectedIndex = 2

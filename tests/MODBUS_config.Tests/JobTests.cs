@@ -31,6 +31,14 @@ namespace MODBUS_config.Tests
 					Assert.Same(p, it.Tag);
 					Assert.Equal("1 портов; 0 устройств", ui.Get<StatusBarPanel>("Ucount").Text);
 					Assert.StartsWith("ver. 1.", ui.Get<StatusBarPanel>("versionPnl").Text);
+					// a full log list drops its first line for each new one and selects the new one
+					ListBox log = ui.Get<ListBox>("LogList");
+					for (int i = log.Items.Count; i < 1000; i++)
+						log.Items.Add("");
+					ui.Call("AddLogMsg", "последнее");
+					ui.WaitFor(() => log.SelectedIndex == 999 && ((string)log.Items[999]).EndsWith("последнее"));
+					ui.Pump(600);
+					Assert.Equal(1, log.Items.Cast<string>().Count(s => s.EndsWith("последнее")));
 				});
 		}
 
@@ -50,6 +58,7 @@ namespace MODBUS_config.Tests
 					SerialPort sp = F<SerialPort>(p, "snP");
 					Assert.Equal((19200, Parity.Even, StopBits.One), (sp.BaudRate, sp.Parity, sp.StopBits));
 					p.Close();
+					Assert.False(p.PortIsOpened());
 					ui.WaitFor(() => ui.Logged("COM7 - " + Constants.LOGbaudChange + " 19200") && ui.Logged(Constants.LOGparityChange + " четный") && ui.Logged(Constants.LOGstopbitChange + " 1"));
 					ui.Click("ResetBtn");
 					Assert.Equal((9600u, (byte)0, (byte)2), (p.BaudRate, p.Parity, p.StopBits));
@@ -96,6 +105,7 @@ namespace MODBUS_config.Tests
 					Assert.Equal(new[] { "4000", "12345", "40000001", "00000001", "DEVICE 1", "9600", "17.05.24" },
 						new[] { "TypeEdit", "SerialEdit", "ModelEdit", "VarEdit", "TEXTEdit", "BoudCombo", "Date" }.Select(n => ui.Get<Control>(n).Text.Trim()));
 					Assert.Equal(1, ui.Get<NumericUpDown>("Addressedit").Value);
+					Assert.Equal(new DateTime(2024, 5, 17), d.DATE);
 					Assert.Equal(new[] { "Измерение", "Настройки" }, ui.Get<UltraTabStripControl>("GridsTabs").Tabs.Select(t => t.Text));
 					C1FlexGrid g = ui.Get<C1FlexGrid>("TreeXXPnl");
 					Assert.Equal(23.5f, g[1, 2]);
@@ -285,6 +295,12 @@ namespace MODBUS_config.Tests
 					ui.Tool("LoadBtn");
 					Assert.Equal("Неверный формат файла. Файл повреждён или принадлежит другому типу прибора.", ui.Msgs.Single());
 					Assert.Equal(7, d.GetParameterByName("gain").FloatVal);
+
+					// a file that holds fewer values than the type has parameters: writing them all fails
+					File.WriteAllLines(ui.FileName, lines.Take(2).Select(l => l.Replace("4001", "4000")));
+					ui.Tool("LoadBtn");
+					ui.Click("WrParamBtn");
+					Assert.Equal(Constants.ErrWriteParam, ui.Msgs.Last());
 				});
 		}
 
@@ -381,8 +397,10 @@ namespace MODBUS_config.Tests
 			using (new Line())
 				Ui.Run(ui =>
 				{
-					ui.Open(1);
 					TabPage page = ui.Get<TabPage>("SetTimePage");
+					ui.Call("SetTimePage_Enter", page, EventArgs.Empty);
+					Assert.False(ui.Get<Timer>("TimeTimer").Enabled);
+					Dev_Universal_Class d = ui.Open(1);
 					ui.Get<TabControl>("Param40XXtab").SelectedTab = page;
 					ui.Call("SetTimePage_Enter", page, EventArgs.Empty);
 					Label dev = ui.Get<Label>("TimeDevLbl");
@@ -392,6 +410,8 @@ namespace MODBUS_config.Tests
 					ui.WaitFor(() => dev.Text.StartsWith(DateTime.Now.ToString("dd.MM.yyyy")));
 					DateTime t = DateTime.ParseExact(dev.Text, "dd.MM.yyyy   HH:mm:ss", null);
 					Assert.InRange((DateTime.Now - t).TotalSeconds, -1, 5);
+					Assert.Equal("", d.GetParameterByName("mnth").WriteParam((ushort)0));
+					ui.WaitFor(() => dev.Text == "Некорректное время");
 					ui.Call("SetTimePage_Leave", page, EventArgs.Empty);
 				});
 		}

@@ -135,6 +135,68 @@ namespace MODBUS_config.Tests
 				Assert.Equal(new ushort[] { 1, 1 }, c);
 				P("cfg").ReadParam();
 				Assert.Equal("ABCD", P("cfg").StringVal);
+				P("lock").BoolVal = true;
+				Assert.Equal("", P("lock").InvalidateParam());
+				port.OpenPort();
+				Assert.Equal((ushort)2, port.ReadRegisters03(1, 4112, 1, ref err)[0]);
+				port.Close();
+			}
+		}
+
+		[Fact]
+		public void Clusters_PackEachMemberAsItsOwnReadAndWriteDo()
+		{
+			using (new Line())
+			{
+				SerialPortClass port = SerialPortClass.CreateSerialPort(Line.Port);
+				Dev_Universal_Class d = Dev_Universal_Class.CreateDevice(port, 0x01000040, 4000, 1);
+				Parameter_Class P(string n) => d.GetParameterByName(n);
+				// lo (offset 5) and hi as a signed short at 4114..4115
+				P("lo").AddedValue = 5;
+				P("hi").Type = Parameter_Class.ParType.Sshort;
+				Assert.Equal("", P("lo").ReadParam());
+				Assert.Equal(((ushort)105, (short)900), (P("lo").UshortVal, P("hi").SshortVal));
+				Assert.Equal("", P("hi").WriteSshort(-3));
+				// kA (float, offset 1) with kB in its cluster at 4116..4118
+				P("kA").AddedValue = 1;
+				P("kA").Claster.Add(P("kB"));
+				P("kB").StartReg = 4116;
+				P("kB").Grupped = true;
+				P("kA").FloatVal = 3.5f;
+				Assert.Equal("", P("kB").WriteUshort(600));
+				byte err = 0;
+				port.OpenPort();
+				ushort[] r = port.ReadRegisters03(1, 4114, 5, ref err);
+				port.Close();
+				Assert.Equal("0064 FFFD 4020 0000 0258", string.Join(" ", r.Select(v => v.ToString("X4"))));
+				// 8 + 16 bits take two registers
+				P("lo").bitsCount = 8;
+				Assert.Equal(2, P("lo").ClasterParCount());
+			}
+		}
+
+		[Fact]
+		public void DeviceFailures_AreNotReportedAsSuccess()
+		{
+			using (var line = new Line(false))
+			{
+				int writes = 0;
+				line.Play(q =>
+				{
+					if (q[1] != 3)
+					{
+						writes++;
+						return Line.Frame(q.Take(6).ToArray());
+					}
+					// the register of the bits fails to read; the command registers end with status 2 (failure)
+					return (q[2] << 8 | q[3]) == 4112 ? Line.Frame(q[0], 0x83, 4) : Line.Frame(q[0], 3, 2, 0, 2);
+				});
+				Dev_Universal_Class d = Dev_Universal_Class.CreateDevice(SerialPortClass.CreateSerialPort(Line.Port), 0x01000040, 4000, 1);
+				Assert.All(new[] { d.GoRESET(), d.GoDEFAULT_SET(), d.GoRESTORE_CLB(), d.GoINIT_ALL(), d.GoSAVE_CLB() }, m => Assert.StartsWith("Ошибка", m));
+				writes = 0;
+				Assert.NotEqual("", d.GetParameterByName("lock").WriteParam(false));
+				Assert.NotEqual("", d.GetParameterByName("lock").InvalidateParam());
+				Assert.Equal(0, writes);
 			}
 		}
 
@@ -154,6 +216,14 @@ namespace MODBUS_config.Tests
 			Assert.True(p.StrToHex((byte*)&g, s, 8, 0));
 			Assert.Equal(1.5f, g);
 			Assert.False(p.StrToHex((byte*)&u, "ZZ", 4, 0));
+			// the byte array form: at most SrcLen bytes, or Base64 text backwards (Napr not 0)
+			byte[] b = new byte[2];
+			Assert.True(p.StrToHex(b, "0x12AB34", 2, 0));
+			Assert.Equal(new byte[] { 0x12, 0xAB }, b);
+			Assert.True(p.StrToHex(b, "1", 1, 0));
+			Assert.True(p.StrToHex(b, "AQI=", 4, 1));
+			Assert.Equal(new byte[] { 1, 2 }, b);
+			Assert.False(p.StrToHex(b, "не Base64", 9, 1));
 		}
 
 		[Fact]
