@@ -902,8 +902,7 @@ namespace MODBUS_config
 						}
 
 
-						ushort pt=ty;
-						switch (pt)
+						switch (ty)
 						{
 							case 1:
 								ttr=Parameter_Class.ParType.Float;

@@ -40,7 +40,7 @@ namespace MODBUS_config
 					{
 						CFGrid[e.Row, e.Col] = GridEditedValue;
 						MessageBox.Show(ErrMsg, Constants.ErrorCaption, System.Windows.Forms.MessageBoxButtons.OK);
-						AddLogMsg((ErrMsg));
+						AddLogMsg(ErrMsg);
 					}
 					if (par.AfterRefresh)
 						if (par.Type != Parameter_Class.ParType.GoGoBtn)
@@ -60,7 +60,7 @@ namespace MODBUS_config
 					if (par.Type != Parameter_Class.ParType.GoGoBtn)
 						CFGrid[e.Row, e.Col] = GridEditedValue;
 					MessageBox.Show(ex.Message, Constants.ErrorCaption, System.Windows.Forms.MessageBoxButtons.OK);
-					AddLogMsg(("GridAfterEdit error:  " + ex.Message));
+					AddLogMsg("GridAfterEdit error:  " + ex.Message);
 				}
 			}
 		}
@@ -75,7 +75,6 @@ namespace MODBUS_config
 					AddLogMsg(Constants.ErrReadDef);
 					return;
 				}
-				object tmp = LastDevTab.Tag;
 				Parameter_Class par = (CFGrid.Tag as Parameter_Class[,])[e.Row, e.Col];
 				GridEditedValue = CFGrid.GetData(e.Row, e.Col);
 				if (par.ReadOnly)
@@ -140,28 +139,28 @@ namespace MODBUS_config
 			string ErrMsgData = "";
 			string ErrMsgOther = "";
 			string SHA_Status = dev.WriteSHAcode(dev.psvd_DQC_lvl, Constants.psvd_DQC);
-			bool ACT = dev.Type == 102 || dev.Type == 111 || dev.Type == 116;
+			bool ACT = dev.Type == DevBaseClass.TypeURZ1 || dev.Type == DevBaseClass.TypeURZ2 || dev.Type == DevBaseClass.TypeURZ3;
 			if (ACT)
 			{
 				SHA_Status = "Для данного типа прибора выбранная функция не поддерживается!";
 			}
 			if (SHA_Status != "")
 			{
-				AddLogMsg((SHA_Status));
+				AddLogMsg(SHA_Status);
 			}
 			else
 			{
 				ErrMsgData = dev.DATEWrite(DateEdit.Value);
 				if (ErrMsgData != "")
 				{
-					AddLogMsg((ErrMsgData));
+					AddLogMsg(ErrMsgData);
 				}
 				ErrMsgOther = dev.SNWrite((int)SNEdit.Value);
 				ErrMsgOther += dev.VERWrite(VarEditOTK.Text);
 				ErrMsgOther += dev.ModelWrite(ModelEditOTK.Text);
 				if (ErrMsgOther != "")
 				{
-					AddLogMsg((ErrMsgOther));
+					AddLogMsg(ErrMsgOther);
 				}
 				if (ExchangeThread(new ThreadStart(ReadExchangeTab)))
 				{
@@ -271,7 +270,7 @@ namespace MODBUS_config
 				Dev_Universal_Class dev = LastDevTab.Tag as Dev_Universal_Class;
 				string res = "";
 				res = dev.WriteSHAcode(dev.psvd_Adjuster_lvl, Constants.psvd_Adjuster);
-				bool ACT = dev.Type == 102 || dev.Type == 111 || dev.Type == 116;
+				bool ACT = dev.Type == DevBaseClass.TypeURZ1 || dev.Type == DevBaseClass.TypeURZ2 || dev.Type == DevBaseClass.TypeURZ3;
 				if (ACT)
 				{
 					res = "Для данного типа прибора выбранная функция не поддерживается!";
@@ -279,7 +278,7 @@ namespace MODBUS_config
 				if (res != "")
 				{
 					MessageBox.Show(res, Constants.WarningCaption, MessageBoxButtons.OK);
-					AddLogMsg((res));
+					AddLogMsg(res);
 				}
 				else
 				{
@@ -288,7 +287,7 @@ namespace MODBUS_config
 					res = dev.GoINIT_ALL();
 					InitText.Text = res;
 					MessageBox.Show(res, Constants.WarningCaption, MessageBoxButtons.OK);
-					AddLogMsg((res));
+					AddLogMsg(res);
 				}
 			}
 		}
@@ -307,7 +306,7 @@ namespace MODBUS_config
 			}
 			string res = "";
 			res = dev.WriteSHAcode(dev.psvd_Adjuster_lvl, Constants.psvd_Adjuster);
-			bool ACT = dev.Type == 102 || dev.Type == 111 || dev.Type == 116;
+			bool ACT = dev.Type == DevBaseClass.TypeURZ1 || dev.Type == DevBaseClass.TypeURZ2 || dev.Type == DevBaseClass.TypeURZ3;
 			if (ACT)
 			{
 				res = "Для данного типа прибора выбранная функция не поддерживается!";
@@ -315,7 +314,7 @@ namespace MODBUS_config
 			if (res != "")
 			{
 				MessageBox.Show(res, Constants.WarningCaption, MessageBoxButtons.OK);
-				AddLogMsg((res));
+				AddLogMsg(res);
 			}
 			else
 			{
@@ -324,7 +323,7 @@ namespace MODBUS_config
 				res = dev.GoSAVE_CLB();
 				SaveClbText.Text = res;
 				MessageBox.Show(res, Constants.WarningCaption, MessageBoxButtons.OK);
-				AddLogMsg((res));
+				AddLogMsg(res);
 			}
 		}
 
@@ -431,7 +430,7 @@ namespace MODBUS_config
 			}
 			catch (Exception ex)
 			{
-				AddLogMsg(("Exchange refresh timer error:  " + ex.Message));
+				AddLogMsg("Exchange refresh timer error:  " + ex.Message);
 				return;
 			}
 		}
@@ -494,14 +493,14 @@ namespace MODBUS_config
 							}
 							Tree.Enabled = true;
 							this.SearchDev.Text = "Начать поиск";
-							AddLogMsg((RefreshingPort.Name + " - " + Constants.LOGendSearch + RefreshingPort.DevicesCount));
+							AddLogMsg(RefreshingPort.Name + " - " + Constants.LOGendSearch + RefreshingPort.DevicesCount);
 							Processing = false;
 							PortDevCountRefresh();
 							Tree.EndUpdate();
 						}
 						catch (Exception ex)
 						{
-							AddLogMsg(("RefreshDeviceOnCOM error:  " + ex.Message));
+							AddLogMsg("RefreshDeviceOnCOM error:  " + ex.Message);
 						}
 						NeedRefreshTree = false;
 					}
@@ -522,7 +521,7 @@ namespace MODBUS_config
 							{
 								foreach (string s in EndDev.LastErrMsg)
 								{
-									AddLogMsg((s));
+									AddLogMsg(s);
 								}
 								EndDev.LastErrMsg.Clear();
 							}

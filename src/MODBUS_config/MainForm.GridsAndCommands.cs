@@ -332,7 +332,7 @@ namespace MODBUS_config
 
 		private void HEX_KeyPress(object sender, System.Windows.Forms.KeyPressEventArgs e)
 		{
-			if (!((e.KeyChar >= (char)48 && e.KeyChar <= (char)57) || (e.KeyChar >= (char)65 && e.KeyChar <= (char)70) || (e.KeyChar >= (char)97 && e.KeyChar <= (char)102)))
+			if (!((e.KeyChar >= '0' && e.KeyChar <= '9') || (e.KeyChar >= 'A' && e.KeyChar <= 'F') || (e.KeyChar >= 'a' && e.KeyChar <= 'f')))
 				e.Handled = true;
 		}
 

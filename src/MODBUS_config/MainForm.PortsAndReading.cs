@@ -225,7 +225,7 @@ namespace MODBUS_config
             if (T.Tag != null)
             {
                 SerialPortClass P = (SerialPortClass)T.Tag;
-                if ((string)SearchDev.Text != "Остановить поиск")
+                if (SearchDev.Text != "Остановить поиск")
                 {
                     AddLogMsg(P.Name + " - " + Constants.LOGstartSearch);
                     Processing = true;

@@ -251,10 +251,8 @@ namespace MODBUS_config
 		#region ----> Closing a window on program exit handler <----
 		private void MainForm_FormClosing(object sender, FormClosingEventArgs e)
 		{
-			SerialPortClass tempPort;
-			foreach(SerialPortClass tempPort2 in MForm.SerialPorts)
+			foreach(SerialPortClass tempPort in MForm.SerialPorts)
 			{
-				tempPort = (SerialPortClass)tempPort2;
 				foreach(DevBaseClass o in tempPort.Device)
 				{
 					o.StopEx = true;
@@ -312,7 +310,7 @@ namespace MODBUS_config
 				+ dt.ToString("T", System.Globalization.DateTimeFormatInfo.InvariantInfo);
 			try
 			{
-				dt = new DateTime((int)timepar[0].UshortVal, (int)timepar[1].UshortVal, (int)timepar[2].UshortVal, (int)timepar[3].UshortVal, (int)timepar[4].UshortVal, (int)timepar[5].UshortVal);
+				dt = new DateTime(timepar[0].UshortVal, timepar[1].UshortVal, timepar[2].UshortVal, timepar[3].UshortVal, timepar[4].UshortVal, timepar[5].UshortVal);
 			}
 			catch
 			{
@@ -352,7 +350,7 @@ namespace MODBUS_config
 
 			try 
 			{
-				bool is64bit = ((IntPtr.Size == 8) ? true : false);
+				bool is64bit = IntPtr.Size == 8;
 				bool res;
 				if(is64bit)
 				{
@@ -401,7 +399,7 @@ namespace MODBUS_config
 							}
 							try
 							{
-								dt[m] = new DateTime((int)DVAL[9] + 2000, (int)DVAL[8], (int)DVAL[7], (int)DVAL[4], (int)DVAL[2], (int)DVAL[0]);
+								dt[m] = new DateTime(DVAL[9] + 2000, DVAL[8], DVAL[7], DVAL[4], DVAL[2], DVAL[0]);
 							}
 							catch
 							{
@@ -418,13 +416,13 @@ namespace MODBUS_config
 				if(ok)
 				{
 					sysTim.wYear = (UInt16)(2000 + DVAL[9]);
-					sysTim.wMonth = (UInt16)(DVAL[8]);
-					sysTim.wDayOfWeek = (UInt16)(DVAL[6]);
-					sysTim.wDay = (UInt16)(DVAL[7]);
-					sysTim.wHour = (UInt16)(DVAL[4]);
-					sysTim.wMinute = (UInt16)(DVAL[2]);
-					sysTim.wSecond = (UInt16)(DVAL[0]);
-					sysTim.wMilliseconds = (UInt16)0;
+					sysTim.wMonth = DVAL[8];
+					sysTim.wDayOfWeek = DVAL[6];
+					sysTim.wDay = DVAL[7];
+					sysTim.wHour = DVAL[4];
+					sysTim.wMinute = DVAL[2];
+					sysTim.wSecond = DVAL[0];
+					sysTim.wMilliseconds = 0;
 					Time.SetLocalTime(ref sysTim);
 				}
 				TimeTimer.Enabled = true;

@@ -58,7 +58,7 @@ namespace MODBUS_config
 		#region переменные
 		public bool AfterRefresh = false;
 		public ArrayList Claster = new ArrayList();
-		public byte color = (byte)8;
+		public byte color = 8;
 		public ushort AddedValue = 0;
 		public ushort NegateValue = 0;
 		public bool Exchangeable = false;
@@ -136,7 +136,7 @@ namespace MODBUS_config
 			Serie.Label = ShortName;
 			int val = ParentDevice.ParametersList.Count;
 			while (val >= Constants.ColorList.Length) val -= (Constants.ColorList.Length - 1);
-			Set_color((byte)(val));
+			Set_color((byte)val);
 
 			if (Type == ParType.List)
 			{
@@ -154,7 +154,7 @@ namespace MODBUS_config
 							strAdd = sh[c, 1].Text;
 							if (strAdd == null) return;
 
-							code = (ushort)(ParentDevice.StrToInt(sh[c, 0].Text, out i));
+							code = (ushort)ParentDevice.StrToInt(sh[c, 0].Text, out i);
 							strList.Add(new ListPoint_Class(code, strAdd));
 							strListLine += strAdd + "|";
 						}
@@ -339,7 +339,7 @@ namespace MODBUS_config
 						tempUS++;
 						*tempUS = DataArray[0];
 
-						FloatVal = TempFloat + (float)AddedValue - (float)NegateValue;
+						FloatVal = TempFloat + AddedValue - NegateValue;
 
 						temp = new ushort[DataArray.Length - 2];
 						for (int i = 2; i < DataArray.Length; i++) temp[i - 2] = DataArray[i];
@@ -546,35 +546,35 @@ namespace MODBUS_config
 					ushort mask = 0;
 					switch (this.Type)
 					{
-						case ParType.bit1: mask = (ushort)1; break;
+						case ParType.bit1: mask = 1; break;
 						
-						case ParType.bit2: mask = (ushort)2; break;
+						case ParType.bit2: mask = 2; break;
 						
-						case ParType.bit3: mask = (ushort)4; break;
+						case ParType.bit3: mask = 4; break;
 						
-						case ParType.bit4: mask = (ushort)8; break;
+						case ParType.bit4: mask = 8; break;
 						
-						case ParType.bit5: mask = (ushort)16; break;
+						case ParType.bit5: mask = 16; break;
 						
-						case ParType.bit6: mask = (ushort)32; break;
+						case ParType.bit6: mask = 32; break;
 						
-						case ParType.bit7: mask = (ushort)64; break;
+						case ParType.bit7: mask = 64; break;
 						
-						case ParType.bit8: mask = (ushort)128; break;
+						case ParType.bit8: mask = 128; break;
 						
-						case ParType.bit9: mask = (ushort)256; break;
+						case ParType.bit9: mask = 256; break;
 						
-						case ParType.bit10: mask = (ushort)512; break;
+						case ParType.bit10: mask = 512; break;
 						
-						case ParType.bit11: mask = (ushort)1024; break;
+						case ParType.bit11: mask = 1024; break;
 						
-						case ParType.bit12: mask = (ushort)2048; break;
+						case ParType.bit12: mask = 2048; break;
 						
-						case ParType.bit13: mask = (ushort)4096; break;
+						case ParType.bit13: mask = 4096; break;
 						
-						case ParType.bit14: mask = (ushort)8192; break;
+						case ParType.bit14: mask = 8192; break;
 						
-						case ParType.bit15: mask = (ushort)16384; break;
+						case ParType.bit15: mask = 16384; break;
 
 						case ParType.bit16: mask = 32768; break;
 					}
@@ -653,7 +653,7 @@ namespace MODBUS_config
 				}
 				if (!this.ParentDevice.ParentPort.Opened)
 				{
-					return this.ParentDevice.ParentPort.DecryptError((byte)0xf7);
+					return this.ParentDevice.ParentPort.DecryptError(0xf7);
 				}
 				byte Err = 0;
 				ushort[] masReg = null;

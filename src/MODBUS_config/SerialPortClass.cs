@@ -156,7 +156,7 @@ namespace MODBUS_config
 
         try
         {
-          for (int i = 0; i < (int)(strHex.Length / 2); i++)
+          for (int i = 0; i < strHex.Length / 2; i++)
           {
             if (i >= SrcLen)
               break;
