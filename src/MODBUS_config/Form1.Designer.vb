@@ -75,7 +75,7 @@ Partial Class Form1
         Me.txt_C0 = New System.Windows.Forms.TextBox()
         Me.Label18 = New System.Windows.Forms.Label()
         Me.rtb_Log = New System.Windows.Forms.RichTextBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btn_ClearLog = New System.Windows.Forms.Button()
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
@@ -608,21 +608,21 @@ Partial Class Form1
         Me.rtb_Log.TabIndex = 41
         Me.rtb_Log.Text = ""
         '
-        'Button1
+        'btn_ClearLog
         '
-        Me.Button1.Location = New System.Drawing.Point(625, 455)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(146, 35)
-        Me.Button1.TabIndex = 42
-        Me.Button1.Text = "Очистить"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btn_ClearLog.Location = New System.Drawing.Point(625, 455)
+        Me.btn_ClearLog.Name = "btn_ClearLog"
+        Me.btn_ClearLog.Size = New System.Drawing.Size(146, 35)
+        Me.btn_ClearLog.TabIndex = 42
+        Me.btn_ClearLog.Text = "Очистить"
+        Me.btn_ClearLog.UseVisualStyleBackColor = True
         '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(9.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(784, 502)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btn_ClearLog)
         Me.Controls.Add(Me.rtb_Log)
         Me.Controls.Add(Me.GroupBox4)
         Me.Controls.Add(Me.btn_WriteAll)
@@ -699,7 +699,7 @@ Partial Class Form1
     Friend WithEvents lbl_Units As System.Windows.Forms.Label
     Friend WithEvents txt_percents As System.Windows.Forms.TextBox
     Friend WithEvents Label20 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btn_ClearLog As System.Windows.Forms.Button
 
 End Class
 End Namespace

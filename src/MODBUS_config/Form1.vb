@@ -157,15 +157,13 @@ Public Class Form1
     ''' Mirror of Add_Float: reads four big-endian bytes starting at index.
     ''' </summary>
     Private Function Get_Float(ByVal index As Integer) As Single
-        Dim result As Single
         Dim b(3) As Byte
         b(3) = RX_Packet(index)
         b(2) = RX_Packet(index + 1)
         b(1) = RX_Packet(index + 2)
         b(0) = RX_Packet(index + 3)
 
-        result = BitConverter.ToSingle(b, 0)
-        Get_Float = result
+        Return BitConverter.ToSingle(b, 0)
     End Function
 
     ''' <summary>
@@ -292,7 +290,7 @@ Public Class Form1
         If (SendCmd() = True) AndAlso (RX_Index = 41) Then
             ' Writes go to the address that last answered. The combo may hold a new address to
             ' assign.
-            Poll_address = Val(Val(cmb_SlaveAddress.Text))
+            Poll_address = Val(cmb_SlaveAddress.Text)
             ' Sensor type
             If RX_Packet(3) < 6 Then
                 cmb_Type.SelectedIndex = RX_Packet(3)
@@ -381,14 +379,11 @@ Public Class Form1
                     cmb_Damping.SelectedIndex = 8
             End Select
 
-            If True Then
-                ' ZMD regs
-                txt_C0.Text = Format(RX_Packet(35) * 256 + RX_Packet(36), "X4")
-                txt_C1.Text = Format(RX_Packet(37) * 256 + RX_Packet(38), "X4")
-                C0_touched = False
-                C1_touched = False
-
-            End If
+            ' ZMD regs
+            txt_C0.Text = Format(RX_Packet(35) * 256 + RX_Packet(36), "X4")
+            txt_C1.Text = Format(RX_Packet(37) * 256 + RX_Packet(38), "X4")
+            C0_touched = False
+            C1_touched = False
         End If
 
 
@@ -557,7 +552,7 @@ Public Class Form1
         lbl_Units.Text = cmb_Units.Text
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btn_ClearLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_ClearLog.Click
         rtb_Log.Text = ""
     End Sub
 End Class

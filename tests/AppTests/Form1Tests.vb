@@ -171,7 +171,7 @@ Public Class Form1Tests
         Assert.Contains("01 04 00 00", F.rtb_Log.Text)
         Assert.Contains("Ответ <", F.rtb_Log.Text)
         Assert.Contains("01 04 24 00", F.rtb_Log.Text)
-        F.Button1.PerformClick()
+        F.btn_ClearLog.PerformClick()
         Assert.Equal("", F.rtb_Log.Text)
         F.cmb_Units.SelectedIndex = 3
         Assert.Equal("кгс/кв.см", F.lbl_Units.Text)
