@@ -1131,7 +1131,7 @@ namespace MODBUS_config
 					return this.WriteUshort(this.UshortVal);
 					
 				case ParType.ExchangeSwitch:
-					if ((Val is bool)) this.BoolVal = (bool)Val;
+					if (Val is bool) this.BoolVal = (bool)Val;
 					else return "Incorrect value type.";
 					return "";
 
