@@ -368,6 +368,7 @@ namespace MODBUS_config
             T.Visible = true;
             T.Selected = true;
             Param40XXtab.SelectedIndex = 0;
+            TimeTimer.Enabled = false;  // смена вкладки в Mono вызывает Enter прежней вкладки после её Leave
             if(D.ParamGrid != null)
             {
                 pictureBox.Image = D.Picture;

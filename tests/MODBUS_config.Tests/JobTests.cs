@@ -417,6 +417,23 @@ namespace MODBUS_config.Tests
 		}
 
 		[Fact]
+		public void TimePage_StopsReadingTheClockWhenAnotherDeviceIsChosen()
+		{
+			using (new Line())
+				Ui.Run(ui =>
+				{
+					ui.Open(1);
+					ui.Get<TabControl>("Param40XXtab").SelectedTab = ui.Get<TabPage>("SetTimePage");
+					Timer timer = ui.Get<Timer>("TimeTimer");
+					Assert.True(timer.Enabled);
+					ui.Choose(ui.Items().First(i => i.Key == "USO" && ((DevBaseClass)i.Tag).Address == 2));
+					Assert.False(timer.Enabled);
+					ui.Choose(ui.Items()[0]);
+					ui.Pump(1200);
+				});
+		}
+
+		[Fact]
 		public void HelpMenu_ShowsTheAboutWindow()
 		{
 			using (new Line())
