@@ -443,13 +443,16 @@ namespace MODBUS_config
 				else
 					if (Processing) prBlink.Icon = BlinkIco;
 
-				if (SearchMsg.Count > 0)
+				lock (SearchMsg.SyncRoot)
 				{
-					foreach (string msg in SearchMsg)
+					if (SearchMsg.Count > 0)
 					{
-						SearchList.Items.Insert(0, msg);
+						foreach (string msg in SearchMsg)
+						{
+							SearchList.Items.Insert(0, msg);
+						}
+						SearchMsg.Clear();
 					}
-					SearchMsg.Clear();
 				}
 				lock (LogMsg.SyncRoot)
 				{

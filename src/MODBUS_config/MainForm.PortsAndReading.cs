@@ -286,7 +286,10 @@ namespace MODBUS_config
                     default:
                         S = S + "Прибор сообщает об ошибке - " + ErrCode.ToString(); break;
                 }
-            SearchMsg.Add(S);
+            lock (SearchMsg.SyncRoot)
+            {
+                SearchMsg.Add(S);
+            }//lock
         }
 
         #endregion
